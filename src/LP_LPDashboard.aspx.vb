@@ -291,10 +291,10 @@ Partial Class LP_LPDashboard
                         ' current culture, e.g. 1234 shows as "1,234" under en-GB.
                         Str.Append("<td align='right' style='padding-right: 1%;'><p>" & FormatNumber(dr("CNT"), 0) & "</p></td>")
                         Str.Append("</tr>")
-                        If (iCnt >= ProTable.Rows.Count) Then
+                        iCnt = iCnt + 1
+                        If (iCnt > ProTable.Rows.Count) Then
                             Exit For
                         End If
-                        iCnt = iCnt + 1
                     Next
                     Str.Append("</table></div>")
                 End If

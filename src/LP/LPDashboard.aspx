@@ -1,5 +1,5 @@
 <%@ Page Language="VB" MasterPageFile="~/LP/LabPortal.master" AutoEventWireup="false"
-    CodeFile="LPDashboard.aspx.vb" Inherits="LP_LPDashboard" EnableEventValidation="false" %>
+    CodeBehind="LPDashboard.aspx.vb" Inherits="LP_LPDashboard" EnableEventValidation="false" %>
 
 <asp:Content ID="Content1" ContentPlaceHolderID="head" runat="Server">
     <script type="text/javascript" src="../js/jquery.jqplot.js"> </script>
@@ -16,6 +16,16 @@
     <script type="text/javascript" src="../js/jqplot.dateAxisRenderer.js"> </script> 
      <link rel="stylesheet" type="text/css" href="../css/jquery.qtip.min.css" />
      <script type="text/javascript" src="../js/jquery.qtip.min.js"></script>
+    <script type="text/javascript">
+        // Fills the summary labels: total, ready, printed, pending, requests.
+        function LoadCount(total, ready, printed, pending, requests) {
+            $('#LBLTotalCount').text(total);
+            $('#LBLResultRdy').text(ready);
+            $('#LBLResultPrint').text(printed);
+            $('#LBLResultPending').text(pending);
+            $('#LBLPendingProceduresCount').text(requests);
+        }
+    </script>
 
 </asp:Content>
 <asp:Content ID="Content2" ContentPlaceHolderID="ContentPlaceHolder1" runat="Server">
@@ -41,7 +51,7 @@
             </div>
             
             <input type="hidden" id="hidSelectedDate" runat="server" />   
-           <asp:Button ID="TempButton" style="display:none;" runat="server" />                
+           <asp:Button ID="TempButton" style="display:none;" runat="server" OnClick="TempButton_Click" />                
         </ContentTemplate>
     </asp:UpdatePanel>
 
