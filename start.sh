@@ -20,7 +20,7 @@ PGPASSWORD=labportal psql -q -h 127.0.0.1 -U labportal -d labportal -f src/App_D
 [ -f "$run/nginx.pid" ] && kill "$(cat "$run/nginx.pid")" 2>/dev/null || true
 pkill -f 'fastcgi-mono-server4.exe' || true
 sleep 1
-PATH=$root/stubs:$PATH MONO_IOMAP=all nohup fastcgi-mono-server4 --applications=/:"$root/src" \
+PATH=$root/stubs:$PATH nohup fastcgi-mono-server4 --applications=/:"$root/src" \
     --socket=tcp:127.0.0.1:9000 --logfile="$run/fastcgi.log" --loglevels=Standard >"$run/fastcgi.out" 2>&1 &
 nginx -e "$run/nginx-error.log" -p "$run" -c "$root/nginx.conf"
 
