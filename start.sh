@@ -15,7 +15,7 @@ runuser -u postgres -- psql -qtAc "SELECT 1 FROM pg_roles WHERE rolname = 'labpo
     runuser -u postgres -- psql -qc "CREATE ROLE labportal LOGIN PASSWORD 'labportal'"
 runuser -u postgres -- psql -qtAc "SELECT 1 FROM pg_database WHERE datname = 'labportal'" | grep -q 1 ||
     runuser -u postgres -- createdb -O labportal labportal
-PGPASSWORD=labportal psql -q -h 127.0.0.1 -U labportal -d labportal -f src/App_Data/LabPortal.sql
+PGPASSWORD=labportal PGOPTIONS=--client-min-messages=warning psql -q -h 127.0.0.1 -U labportal -d labportal -f src/App_Data/LabPortal.sql
 
 [ -f "$run/nginx.pid" ] && kill "$(cat "$run/nginx.pid")" 2>/dev/null || true
 pkill -f 'fastcgi-mono-server4.exe' || true
