@@ -35,7 +35,6 @@ Partial Class LP_LPDashboard
     End Sub
 
     Private Sub CreateDashboard()
-        Dim sBuilder As New StringBuilder
         DrawSummaryDiv()
     End Sub
 
@@ -251,9 +250,6 @@ Partial Class LP_LPDashboard
     <WebMethod()> _
     Public Shared Function LoadTopTest(ByVal DayType As String, ByVal Seldate As String) As Dictionary(Of String, String)
         Dim ProTable As New DataTable
-        Dim Cat As StringBuilder
-        Dim SComp As StringBuilder
-        Dim SPend As StringBuilder
         Dim Str As System.Text.StringBuilder
         Dim dr As DataRow
         Dim objBLL As New LabPortalBLL
@@ -261,9 +257,6 @@ Partial Class LP_LPDashboard
         Dim objGFun As New GenFunction
         Dim Dic As Dictionary(Of String, String)
         Str = New StringBuilder
-        Cat = New StringBuilder
-        SComp = New StringBuilder
-        SPend = New StringBuilder
         iCnt = 1
         Dim provider As IFormatProvider = CultureInfo.CreateSpecificCulture("en-GB").DateTimeFormat
         Dim Dt As String = String.Format("{0}", Seldate)
@@ -328,7 +321,6 @@ Partial Class LP_LPDashboard
             ProTable = objBLL.GetDailyProCountPending(HttpContext.Current.Session("LPRHCode"))
             If Not IsNothing(ProTable) Then
                 If ProTable.Rows.Count > 0 Then
-                    Dim StrItems As String = ""
                     CompType = "I"  'For Items
                     Type = "COUNT"
 
@@ -428,10 +420,8 @@ Partial Class LP_LPDashboard
         Dim ResultPending As Integer = 0
         Dim ReqPending As Integer = 0
         Dim strBld As String
-        Dim ProTable As New DataTable
         Dim objGFun As New GenFunction
         Dim objBLL As New LabPortalBLL
-        Dim Str As String = ""
         Dim provider As IFormatProvider = CultureInfo.CreateSpecificCulture("en-GB").DateTimeFormat
         Dim Dt As String = String.Format("{0}", Seldate)
         Dim seldate1 As DateTime
