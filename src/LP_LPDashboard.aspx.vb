@@ -419,7 +419,7 @@ Partial Class LP_LPDashboard
         Dim ResultPrint As Integer = 0
         Dim ResultPending As Integer = 0
         Dim ReqPending As Integer = 0
-        Dim strBld As String
+        Dim CountsJson As String
         Dim objGFun As New GenFunction
         Dim objBLL As New LabPortalBLL
         Dim provider As IFormatProvider = CultureInfo.CreateSpecificCulture("en-GB").DateTimeFormat
@@ -439,12 +439,12 @@ Partial Class LP_LPDashboard
             Dim js As New Script.Serialization.JavaScriptSerializer()
             ' The JSON array goes back as a plain string. The page-method response wraps it again,
             ' so the client has to parse it a second time.
-            strBld = js.Serialize(Arr)
+            CountsJson = js.Serialize(Arr)
         Catch ex As Exception
             objGFun.AddToLogFile("Method : " + System.Reflection.MethodBase.GetCurrentMethod().Name + " , Exception: " + ex.Message + " Exception Path : " + (System.Web.HttpContext.Current.Request.RawUrl), ex, "", "")
         End Try
-        ' If anything above throws, strBld is never assigned and the client receives null.
-        Return strBld
+        ' If anything above throws, CountsJson is never assigned and the client receives null.
+        Return CountsJson
     End Function
 
 End Class
